@@ -1,0 +1,10 @@
+namespace ACXBARLib
+{
+    using System.Runtime.InteropServices;
+
+    /// <summary>
+    /// Receives the control's stock Click event, which has no arguments.
+    /// </summary>
+    [ComVisible(false)]
+    public delegate void _DAcxBarEvents_ClickEventHandler();
+}
