@@ -13,6 +13,16 @@ namespace ACXSPCLib
     [ComImport, Guid("FCF7B644-468A-11D3-A633-004033AAF1A6"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch), TypeLibType(TypeLibTypeFlags.FHidden | TypeLibTypeFlags.FDispatchable)]
     public interface _DAcxSPC
     {
+        [DispId(1)]
+        int DataPointNumber { [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall), DispId(1)] get; [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall), DispId(1)] set; }
+        [DispId(2)]
+        float MaximumRange { [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall), DispId(2)] get; [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall), DispId(2)] set; }
+        [DispId(3)]
+        float MinimumRange { [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall), DispId(3)] get; [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall), DispId(3)] set; }
+        [DispId(4)]
+        short SeparateNumber { [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall), DispId(4)] get; [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall), DispId(4)] set; }
+        [DispId(5)]
+        int AcxSPCID { [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall), DispId(5)] get; [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall), DispId(5)] set; }
         /// <summary>
         /// PreserveSig passes the component's result back as the return value, without turning it
         /// into an exception.
@@ -129,6 +139,16 @@ namespace ACXSPCLib
     [ComImport, ClassInterface(ClassInterfaceType.None), ComSourceInterfaces("ACXSPCLib._DAcxSPCEvents\0\0"), Guid("FCF7B646-468A-11D3-A633-004033AAF1A6"), TypeLibType(TypeLibTypeFlags.FCanCreate | TypeLibTypeFlags.FLicensed | TypeLibTypeFlags.FControl)]
     public class AcxSPCClass : _DAcxSPC, AcxSPC, _DAcxSPCEvents_Event
     {
+        [DispId(1)]
+        public virtual extern int DataPointNumber { [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall), DispId(1)] get; [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall), DispId(1)] set; }
+        [DispId(2)]
+        public virtual extern float MaximumRange { [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall), DispId(2)] get; [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall), DispId(2)] set; }
+        [DispId(3)]
+        public virtual extern float MinimumRange { [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall), DispId(3)] get; [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall), DispId(3)] set; }
+        [DispId(4)]
+        public virtual extern short SeparateNumber { [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall), DispId(4)] get; [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall), DispId(4)] set; }
+        [DispId(5)]
+        public virtual extern int AcxSPCID { [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall), DispId(5)] get; [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall), DispId(5)] set; }
         [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall), DispId(6)]
         public virtual extern short SetDataValue([MarshalAs(UnmanagedType.Struct)] object vInData);
         [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall), DispId(7)]
@@ -360,6 +380,7 @@ namespace ACXSPCLib
         event _DAcxSPCEvents_RangeOverHistogramEventHandler RangeOverHistogram;
     }
 
+    [ComEventInterface(typeof(_DAcxSPCEvents), typeof(_DAcxSPCEvents_EventProvider))]
     public interface _DAcxSPCEvents_Event
     {
         [DispId(1)]

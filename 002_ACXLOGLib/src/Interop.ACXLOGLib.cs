@@ -146,6 +146,32 @@ namespace ACXLOGLib
         {
             this.m_ConnectionPointContainer = (ComTypes.IConnectionPointContainer) connectionPointContainer;
         }
+
+        /// <summary>
+        /// Unadvises every sink still in the list and releases the connection point, as the last
+        /// remove does.
+        /// </summary>
+        private void Finalize()
+        {
+            Monitor.Enter(this);
+            try
+            {
+                if (this.m_ConnectionPoint != null)
+                {
+                    foreach (_DAcxLogEvents_SinkHelper helper in this.m_aEventSinkHelpers)
+                    {
+                        this.m_ConnectionPoint.Unadvise(helper.m_dwCookie);
+                    }
+                    Marshal.ReleaseComObject(this.m_ConnectionPoint);
+                    this.m_ConnectionPoint = null;
+                    this.m_aEventSinkHelpers = null;
+                }
+            }
+            finally
+            {
+                Monitor.Exit(this);
+            }
+        }
     }
 
     /// <summary>
@@ -155,6 +181,12 @@ namespace ACXLOGLib
     [ComImport, Guid("4E03C506-6A55-11D2-9F12-00804C0C0E1D"), ClassInterface(ClassInterfaceType.None), TypeLibType(TypeLibTypeFlags.FCanCreate | TypeLibTypeFlags.FLicensed | TypeLibTypeFlags.FControl), DefaultMember("_FileName"), ComSourceInterfaces("ACXLOGLib._DAcxLogEvents\0\0")]
     public class AcxLogClass : _DAcxLog, AcxLog, _DAcxLogEvents_Event
     {
+        [DispId(1)]
+        public virtual extern string FileName { [return: MarshalAs(UnmanagedType.BStr)] [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(1)] get; [param: MarshalAs(UnmanagedType.BStr)] [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(1)] set; }
+        [DispId(2)]
+        public virtual extern short BlockDataColumn { [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(2)] get; [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(2)] set; }
+        [DispId(3)]
+        public virtual extern int BlockDataCount { [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(3)] get; [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(3)] set; }
         /// <summary>
         /// DispId -552 is the standard DISPID for AboutBox.
         /// </summary>
@@ -181,6 +213,8 @@ namespace ACXLOGLib
         public virtual extern short WriteBlockData([MarshalAs(UnmanagedType.Struct)] object Data);
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(0x16), PreserveSig]
         public virtual extern short WriteLineData([MarshalAs(UnmanagedType.Struct)] object Data);
+
+        public virtual extern event _DAcxLogEvents_OnErrorEventHandler OnError;
     }
 
     [ComVisible(false)]
@@ -196,6 +230,12 @@ namespace ACXLOGLib
     [ComImport, Guid("4E03C504-6A55-11D2-9F12-00804C0C0E1D"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch), TypeLibType(TypeLibTypeFlags.FHidden | TypeLibTypeFlags.FDispatchable), DefaultMember("_FileName")]
     public interface _DAcxLog
     {
+        [DispId(1)]
+        string FileName { [return: MarshalAs(UnmanagedType.BStr)] [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(1)] get; [param: MarshalAs(UnmanagedType.BStr)] [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(1)] set; }
+        [DispId(2)]
+        short BlockDataColumn { [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(2)] get; [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(2)] set; }
+        [DispId(3)]
+        int BlockDataCount { [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(3)] get; [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(3)] set; }
         [PreserveSig, DispId(0x17), MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         bool ShowProperty();
         [PreserveSig, DispId(20), MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
@@ -211,5 +251,17 @@ namespace ACXLOGLib
         short Start();
         [DispId(0x13), MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), PreserveSig]
         short Stop();
+    }
+
+    public interface AcxLog
+    {
+        event _DAcxLogEvents_OnErrorEventHandler OnError;
+    }
+
+    [ComEventInterface(typeof(_DAcxLogEvents), typeof(_DAcxLogEvents_EventProvider))]
+    public interface _DAcxLogEvents_Event
+    {
+        [DispId(1)]
+        event _DAcxLogEvents_OnErrorEventHandler OnError;
     }
 }

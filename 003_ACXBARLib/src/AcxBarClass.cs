@@ -50,6 +50,14 @@ namespace ACXBARLib
         public virtual extern bool ShowProperty();
 
         // Properties
+        [DispId(1)]
+        public virtual extern float DataMaximumRange { [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall), DispId(1)] get; [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall), DispId(1)] set; }
+        [DispId(2)]
+        public virtual extern short BarNumber { [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall), DispId(2)] get; [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall), DispId(2)] set; }
+        [DispId(3)]
+        public virtual extern float ItemMinimumRange { [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall), DispId(3)] get; [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall), DispId(3)] set; }
+        [DispId(4)]
+        public virtual extern float ItemMaximumRange { [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall), DispId(4)] get; [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall), DispId(4)] set; }
         [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall), SpecialName, DispId(0)]
         public virtual extern float get__Value(short BarNumber);
         [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall), SpecialName, DispId(0)]
@@ -66,5 +74,14 @@ namespace ACXBARLib
         public virtual extern short get_RangeStatus(short BarNumber);
         [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall), SpecialName, DispId(0x30)]
         public virtual extern void set_RangeStatus(short BarNumber, short p1);
+
+        // Events
+        public virtual extern event _DAcxBarEvents_AlarmEventEventHandler AlarmEvent;
+        public virtual extern event _DAcxBarEvents_RangeOverEventHandler RangeOver;
+        public virtual extern event _DAcxBarEvents_OnErrorEventHandler OnError;
+        public virtual extern event _DAcxBarEvents_ClickEventHandler Click;
+        public virtual extern event _DAcxBarEvents_DblClickEventHandler DblClick;
+        public virtual extern event _DAcxBarEvents_MouseDownEventHandler MouseDown;
+        public virtual extern event _DAcxBarEvents_MouseUpEventHandler MouseUp;
     }
 }

@@ -11,6 +11,14 @@ namespace ACXBARLib
     [ComImport, TypeLibType(TypeLibTypeFlags.FHidden | TypeLibTypeFlags.FDispatchable), Guid("70703484-1823-11D3-8894-00A0C97799F6"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     public interface _DAcxBar
     {
+        [DispId(1)]
+        float DataMaximumRange { [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall), DispId(1)] get; [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall), DispId(1)] set; }
+        [DispId(2)]
+        short BarNumber { [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall), DispId(2)] get; [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall), DispId(2)] set; }
+        [DispId(3)]
+        float ItemMinimumRange { [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall), DispId(3)] get; [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall), DispId(3)] set; }
+        [DispId(4)]
+        float ItemMaximumRange { [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall), DispId(4)] get; [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall), DispId(4)] set; }
         /// <summary>
         /// Passed as a VARIANT, so the control decides what shapes of alarm data it accepts. The
         /// short result is a status code.

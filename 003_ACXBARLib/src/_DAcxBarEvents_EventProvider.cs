@@ -583,5 +583,73 @@ namespace ACXBARLib
         {
             this.m_ConnectionPointContainer = (IConnectionPointContainer) connectionPointContainer;
         }
+
+        event _DAcxBarEvents_AlarmEventEventHandler _DAcxBarEvents_Event.AlarmEvent
+        {
+            add { add_AlarmEvent(value); }
+            remove { remove_AlarmEvent(value); }
+        }
+
+        event _DAcxBarEvents_RangeOverEventHandler _DAcxBarEvents_Event.RangeOver
+        {
+            add { add_RangeOver(value); }
+            remove { remove_RangeOver(value); }
+        }
+
+        event _DAcxBarEvents_OnErrorEventHandler _DAcxBarEvents_Event.OnError
+        {
+            add { add_OnError(value); }
+            remove { remove_OnError(value); }
+        }
+
+        event _DAcxBarEvents_ClickEventHandler _DAcxBarEvents_Event.Click
+        {
+            add { add_Click(value); }
+            remove { remove_Click(value); }
+        }
+
+        event _DAcxBarEvents_DblClickEventHandler _DAcxBarEvents_Event.DblClick
+        {
+            add { add_DblClick(value); }
+            remove { remove_DblClick(value); }
+        }
+
+        event _DAcxBarEvents_MouseDownEventHandler _DAcxBarEvents_Event.MouseDown
+        {
+            add { add_MouseDown(value); }
+            remove { remove_MouseDown(value); }
+        }
+
+        event _DAcxBarEvents_MouseUpEventHandler _DAcxBarEvents_Event.MouseUp
+        {
+            add { add_MouseUp(value); }
+            remove { remove_MouseUp(value); }
+        }
+
+        /// <summary>
+        /// Unadvises every sink still in the list and releases the connection point, as the last
+        /// remove does.
+        /// </summary>
+        private void Finalize()
+        {
+            Monitor.Enter(this);
+            try
+            {
+                if (m_ConnectionPoint != null)
+                {
+                    foreach (_DAcxBarEvents_SinkHelper sinkHelper in m_aEventSinkHelpers)
+                    {
+                        m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
+                    }
+                    Marshal.ReleaseComObject(m_ConnectionPoint);
+                    m_ConnectionPoint = null;
+                    m_aEventSinkHelpers = null;
+                }
+            }
+            finally
+            {
+                Monitor.Exit(this);
+            }
+        }
     }
 }

@@ -316,7 +316,7 @@ namespace AxACXSPCLib
             if(ocx == null)
                 throw new AxHost.InvalidActiveXStateException("get_Value", AxHost.ActiveXInvokeKind.MethodInvoke);
             
-            float ret_val =  (float)ocx.get_Value(lArrayNumber);
+            float ret_val =  (float)ocx.get__Value(lArrayNumber);
             return ret_val;
         }
         public virtual void set_Value(int lArrayNumber, float param0)
@@ -324,7 +324,7 @@ namespace AxACXSPCLib
             if(ocx == null)
                 throw new AxHost.InvalidActiveXStateException("set_Value", AxHost.ActiveXInvokeKind.MethodInvoke);
             
-            ocx.set_Value(lArrayNumber, param0);
+            ocx.set__Value(lArrayNumber, param0);
         }
         /// <summary>
         /// outData is passed by ref as a single int. The histogram values are written into or from
