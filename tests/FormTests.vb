@@ -1,0 +1,131 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports Xunit
+
+''' <summary>
+''' Drives the form as the program joins it: shown under Xvfb, its buttons pressed with
+''' PerformClick, in a folder of the test's own for the CSV file.
+''' </summary>
+Public Class FormTests
+    Implements IDisposable
+
+    ReadOnly m_Folder As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+    ReadOnly m_Form As New Global.eTest_Histogram.eTest_Histogram
+
+    Public Sub New()
+        Directory.CreateDirectory(m_Folder)
+        Environment.CurrentDirectory = m_Folder
+        m_Form.Show()
+        Application.DoEvents()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        m_Form.Dispose()
+        Environment.SetEnvironmentVariable("AIO_STANDIN_VOLTS", Nothing)
+        Directory.Delete(m_Folder, True)
+    End Sub
+
+    Function Field(ByVal Name As String) As Control
+        Return m_Form.Controls(Name)
+    End Function
+
+    Sub Press(ByVal Name As String)
+        CType(Field(Name), Button).PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub WindowOpensWithTheDefaults()
+        Assert.Equal("AIO000", Field("TextDevice").Text)
+        Assert.Equal("0", Field("TextTarget").Text)
+        Assert.Equal("1000", Field("TextSamples").Text)
+        Assert.Equal("5", Field("TextLimit").Text)
+    End Sub
+
+    <Fact>
+    Public Sub InitialiseOpensTheDeviceOrShowsTheDriverError()
+        Press("ButtonInit")
+        Assert.Equal("デバイスAIO000の初期化処理が正常終了しました。" & vbCrLf, Field("TextInf").Text)
+
+        Field("TextDevice").Text = "AIO999"
+        Press("ButtonInit")
+        Assert.Equal("関数AioInitでエラーが発生しました。" & vbCrLf &
+                     "エラーコード：10001" & vbCrLf &
+                     "エラー内容：デバイス名が正しくありません。" & vbCrLf, Field("TextInf").Text)
+    End Sub
+
+    <Fact>
+    Public Sub StartShowsStatisticsHistogramAndCsv()
+        ' 1.5 V is code 37683.2 on ±10 V at 16 bits; the target is set to the same level.
+        Environment.SetEnvironmentVariable("AIO_STANDIN_VOLTS", "1.5")
+        Field("TextTarget").Text = "1.5"
+        Press("ButtonInit")
+        Press("ButtonStart")
+
+        Dim Average As Double = CDbl(Field("LabelAverage").Text)
+        Assert.InRange(Average, 37682.5, 37684)
+        Assert.InRange(CDbl(Field("LabelSD").Text), 1.5, 2.5)
+        Assert.InRange(CInt(Field("LabelMax").Text), 37684, 37700)
+        Assert.InRange(CInt(Field("LabelMin").Text), 37666, 37682)
+        Assert.InRange(CDbl(Field("LabelTotal").Text), Average * 1000 - 50, Average * 1000 + 50)
+        Assert.Equal("37683", Field("LabelTargetBin").Text)
+
+        Dim Counts() As Integer = Array.ConvertAll(File.ReadAllLines("eTest_Histogram.csv"), AddressOf Integer.Parse)
+        Assert.Equal(10, Counts.Length)
+        Assert.InRange(Counts.Sum(), 900, 1000)
+        Dim Bar = CType(CType(Field("AxAcxBar1"), AxACXBARLib.AxAcxBar).GetOcx(), ActiveX.AcxBarStandIn)
+        Assert.Equal(Array.ConvertAll(Counts, Function(c) CDbl(c)), Bar.Values)
+        Assert.EndsWith("データ取得と解析が完了しました。" & vbCrLf, Field("TextInf").Text)
+    End Sub
+
+    <Fact>
+    Public Sub StartBeforeInitialiseShowsTheDriverError()
+        Press("ButtonStart")
+        Assert.Contains("関数AioSetAiStopTimesでエラーが発生しました。" & vbCrLf & "エラーコード：10002", Field("TextInf").Text)
+    End Sub
+
+    <Fact>
+    Public Sub RangeOverHistogramGivesTheCountsAboveAndBelow()
+        Dim Spc = CType(Field("AxAcxSPC1"), AxACXSPCLib.AxAcxSPC)
+        Dim Above As Integer = -1, Below As Integer = -1
+        AddHandler Spc.RangeOverHistogram, Sub(s, e)
+                                               Above = e.lMaximumNumber
+                                               Below = e.lMinimumNumber
+                                           End Sub
+        Spc.DataPointNumber = 6
+        Spc.SetDataValue(New Integer() {-9, -5, 0, 5, 7, 8})
+        Spc.SeparateNumber = 3
+        Spc.MaximumRange = 5
+        Spc.MinimumRange = -5
+        Dim Data As Object = Nothing
+        Spc.GetHistogramDataEx(Data)
+
+        ' Classes [-5, 0) and [0, 5]: the last one holds its upper boundary too.
+        Assert.Equal(New Integer() {1, 2}, Data)
+        Assert.Equal(2, Above)
+        Assert.Equal(1, Below)
+    End Sub
+
+    <Fact>
+    Public Sub RangeOverGivesTheBarOverTheMaximum()
+        Dim Bar = CType(Field("AxAcxBar1"), AxACXBARLib.AxAcxBar)
+        Dim Status As Short = -1, Number As Short = -1
+        AddHandler Bar.RangeOver, Sub(s, e)
+                                      Status = e.rangeStatus
+                                      Number = e.barNumber
+                                  End Sub
+        Bar.DataMaximumRange = 10
+        Bar.BarNumber = 3
+        Bar.DisplayData(New Integer() {1, 11, 2})
+
+        Assert.Equal(1S, Status)
+        Assert.Equal(1S, Number)
+    End Sub
+
+    <Fact>
+    Public Sub WrapperMemberThrowsBeforeItsControlExists()
+        Using Spc As New AxACXSPCLib.AxAcxSPC
+            Assert.Throws(Of AxACXSPCLib.AxHost.InvalidActiveXStateException)(Function() Spc.DataPointNumber)
+        End Using
+    End Sub
+
+End Class
