@@ -99,10 +99,7 @@ namespace ActiveX
         {
             public ClsidAttribute(string clsid)
             {
-                Value = clsid;
             }
-
-            public string Value { get; }
         }
 
         public enum ActiveXInvokeKind
