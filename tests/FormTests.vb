@@ -106,6 +106,35 @@ Public Class FormTests
     End Sub
 
     <Fact>
+    Public Sub ValuesExtremesAndHistogramArraysFollowTheData()
+        Dim Spc = CType(Field("AxAcxSPC1"), AxACXSPCLib.AxAcxSPC)
+        Spc.DataPointNumber = 5
+        Spc.SetDataValue(New Double() {4, -1, 7, 2, 7})
+        Spc(1) = 8
+        Assert.Equal(8.0F, Spc.GetMaximumData())
+        Assert.Equal(28.0F, Spc.GetSumData())
+
+        ' From index 2 on: the first of the two 7s, and the 2 at index 3.
+        Dim Value As Single, Index As Integer
+        Assert.Equal(0, Spc.GetMaximumDataEx(2, Value, Index))
+        Assert.Equal({7.0F, 2.0F}, {Value, CSng(Index)})
+        Assert.Equal(0, Spc.GetMinimumDataEx(1, Value, Index))
+        Assert.Equal({2.0F, 3.0F}, {Value, CSng(Index)})
+        Assert.NotEqual(0, Spc.GetMaximumDataEx(5, Value, Index))
+
+        ' Classes [0, 5) and [5, 10] hold 4, 2 and 8, 7, 7.
+        Spc.SeparateNumber = 3
+        Spc.MaximumRange = 10
+        Spc.MinimumRange = 0
+        Dim Doubles(1) As Double, Counts(1) As Integer
+        Assert.Equal(0S, Spc.GetHistogramData(Doubles))
+        Assert.Equal(New Double() {2, 3}, Doubles)
+        Assert.Equal(0S, Spc.GetHistogramDataInLONG(Counts(0)))
+        Assert.Equal(New Integer() {2, 3}, Counts)
+        Assert.NotEqual(0S, Spc.GetHistogramData(New Double(0) {}))
+    End Sub
+
+    <Fact>
     Public Sub RangeOverGivesTheBarOverTheMaximum()
         Dim Bar = CType(Field("AxAcxBar1"), AxACXBARLib.AxAcxBar)
         Dim Status As Short = -1, Number As Short = -1

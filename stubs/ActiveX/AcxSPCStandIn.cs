@@ -1,10 +1,11 @@
-// Stand-in for the statistics ActiveX control, which needs COM. It does the real work for the
-// members that the program calls; the others throw NotSupportedException.
+// Stand-in for the statistics ActiveX control, which needs COM. It does the real work for every
+// member of the control's interface.
 using System;
 using System.Collections;
 using System.Collections.Generic;
 using System.Linq;
 using System.Runtime.InteropServices;
+using System.Windows.Forms;
 using ACXSPCLib;
 
 namespace ActiveX
@@ -14,6 +15,8 @@ namespace ActiveX
     {
         private const short ERR_NOT_ARRAY = 1;
         private const short ERR_TOO_FEW = 2;
+        private const short ERR_START_INDEX = 3;
+        private const short ERR_ARRAY_TOO_SMALL = 4;
 
         private readonly List<_DAcxSPCEvents> sinks = new List<_DAcxSPCEvents>();
         private double[] values = new double[0];
@@ -76,11 +79,139 @@ namespace ActiveX
         }
 
         /// <summary>
+        /// The value at lArrayNumber, counted from 0.
+        /// </summary>
+        public float get__Value(int lArrayNumber)
+        {
+            return (float)values[lArrayNumber];
+        }
+
+        public void set__Value(int lArrayNumber, float p1)
+        {
+            values[lArrayNumber] = p1;
+        }
+
+        /// <summary>
+        /// The largest of the values from StartIndexNumber on, and the index where it first occurs.
+        /// </summary>
+        public int GetMaximumDataEx(int StartIndexNumber, ref float MaximumValue, ref int MaximumIndexNumber)
+        {
+            return FindFrom(StartIndexNumber, 1, ref MaximumValue, ref MaximumIndexNumber);
+        }
+
+        public int GetMinimumDataEx(int lStartIndexNumber, ref float fMinimumValue, ref int lMinimumIndexNumber)
+        {
+            return FindFrom(lStartIndexNumber, -1, ref fMinimumValue, ref lMinimumIndexNumber);
+        }
+
+        public short GetHistogramDataEx(ref object vOutData)
+        {
+            vOutData = CountHistogram();
+            return 0;
+        }
+
+        /// <summary>
+        /// Writes the counts into the numeric array that the caller passes in.
+        /// </summary>
+        public short GetHistogramData(object vOutData)
+        {
+            Array data = vOutData as Array;
+            if (data == null)
+                return Fail(ERR_NOT_ARRAY);
+            if (data.Length < SeparateNumber - 1)
+                return Fail(ERR_ARRAY_TOO_SMALL);
+
+            int[] counts = CountHistogram();
+            for (int i = 0; i < counts.Length; i++)
+                data.SetValue(Convert.ChangeType(counts[i], data.GetType().GetElementType()), i);
+            return 0;
+        }
+
+        /// <summary>
+        /// Writes the counts from the location of OutData on, as the control does through a pointer:
+        /// the caller passes the first element of an Integer array with room for all of them.
+        /// </summary>
+        public unsafe short GetHistogramDataInLONG(ref int OutData)
+        {
+            int[] counts = CountHistogram();
+            fixed (int* p = &OutData)
+            {
+                for (int i = 0; i < counts.Length; i++)
+                    p[i] = counts[i];
+            }
+            return 0;
+        }
+
+        /// <summary>
+        /// The control's property page: the five properties in a grid, closed with OK.
+        /// </summary>
+        public bool ShowProperty()
+        {
+            using (Form page = new Form())
+            {
+                Button ok = new Button { Text = "OK", DialogResult = DialogResult.OK, Dock = DockStyle.Bottom };
+                page.Text = "AcxSPC";
+                page.Controls.Add(new PropertyGrid { SelectedObject = this, Dock = DockStyle.Fill });
+                page.Controls.Add(ok);
+                page.AcceptButton = ok;
+                page.ShowDialog();
+            }
+            return true;
+        }
+
+        public void AboutBox()
+        {
+            MessageBox.Show("Stand-in for the AcxSPC statistics control.", "About AcxSPC");
+        }
+
+        public string GetErrorString(short sErrorCode)
+        {
+            switch (sErrorCode)
+            {
+                case ERR_NOT_ARRAY:
+                    return "The data is not an array.";
+                case ERR_TOO_FEW:
+                    return "The data holds fewer values than DataPointNumber.";
+                case ERR_START_INDEX:
+                    return "The start index is outside the data.";
+                case ERR_ARRAY_TOO_SMALL:
+                    return "The array has room for fewer than SeparateNumber - 1 counts.";
+                default:
+                    return "Unknown error code.";
+            }
+        }
+
+        private short Fail(short code)
+        {
+            foreach (_DAcxSPCEvents sink in sinks.ToArray())
+                sink.OnError(code);
+            return code;
+        }
+
+        /// <summary>
+        /// Finds the largest value from start on when sign is 1, the smallest when it is -1.
+        /// </summary>
+        private int FindFrom(int start, int sign, ref float value, ref int index)
+        {
+            if (start < 0 || start >= values.Length)
+                return Fail(ERR_START_INDEX);
+
+            index = start;
+            for (int i = start + 1; i < values.Length; i++)
+            {
+                if (sign * values[i] > sign * values[index])
+                    index = i;
+            }
+            value = (float)values[index];
+            return 0;
+        }
+
+        /// <summary>
         /// Gives the counts of the SeparateNumber - 1 classes between SeparateNumber equally spaced
         /// boundaries from MinimumRange to MaximumRange. A class holds its lower boundary, the last
         /// one its upper boundary too. Values outside the range are counted for RangeOverHistogram.
         /// </summary>
-        public short GetHistogramDataEx(ref object vOutData)
+        private int[] CountHistogram()
         {
             int[] counts = new int[SeparateNumber - 1];
             double width = (MaximumRange - MinimumRange) / (double)counts.Length;
@@ -96,42 +227,12 @@ namespace ActiveX
                 else
                     counts[Math.Min((int)((v - MinimumRange) / width), counts.Length - 1)]++;
             }
-            vOutData = counts;
             if (above + below > 0)
             {
                 foreach (_DAcxSPCEvents sink in sinks.ToArray())
                     sink.RangeOverHistogram(above, below);
             }
-            return 0;
+            return counts;
         }
-
-        public string GetErrorString(short sErrorCode)
-        {
-            switch (sErrorCode)
-            {
-                case ERR_NOT_ARRAY:
-                    return "The data is not an array.";
-                case ERR_TOO_FEW:
-                    return "The data holds fewer values than DataPointNumber.";
-                default:
-                    return "Unknown error code.";
-            }
-        }
-
-        private short Fail(short code)
-        {
-            foreach (_DAcxSPCEvents sink in sinks.ToArray())
-                sink.OnError(code);
-            return code;
-        }
-
-        short _DAcxSPC.GetHistogramData(object vOutData) { throw new NotSupportedException(); }
-        bool _DAcxSPC.ShowProperty() { throw new NotSupportedException(); }
-        short _DAcxSPC.GetHistogramDataInLONG(ref int OutData) { throw new NotSupportedException(); }
-        int _DAcxSPC.GetMaximumDataEx(int StartIndexNumber, ref float MaximumValue, ref int MaximumIndexNumber) { throw new NotSupportedException(); }
-        int _DAcxSPC.GetMinimumDataEx(int lStartIndexNumber, ref float fMinimumValue, ref int lMinimumIndexNumber) { throw new NotSupportedException(); }
-        float _DAcxSPC.get__Value(int lArrayNumber) { throw new NotSupportedException(); }
-        void _DAcxSPC.set__Value(int lArrayNumber, float p1) { throw new NotSupportedException(); }
-        void _DAcxSPC.AboutBox() { throw new NotSupportedException(); }
     }
 }
