@@ -70,7 +70,7 @@ Public Class FormTests
         Assert.Equal("37683", Field("LabelTargetBin").Text)
 
         Dim Counts() As Integer = Array.ConvertAll(File.ReadAllLines("eTest_Histogram.csv"), AddressOf Integer.Parse)
-        Assert.Equal(10, Counts.Length)
+        Assert.Equal(11, Counts.Length)
         Assert.InRange(Counts.Sum(), 900, 1000)
         Dim Bar = CType(CType(Field("AxAcxBar1"), AxACXBARLib.AxAcxBar).GetOcx(), ActiveX.AcxBarStandIn)
         Assert.Equal(Array.ConvertAll(Counts, Function(c) CDbl(c)), Bar.Values)
@@ -93,7 +93,7 @@ Public Class FormTests
                                            End Sub
         Spc.DataPointNumber = 6
         Spc.SetDataValue(New Integer() {-9, -5, 0, 5, 7, 8})
-        Spc.SeparateNumber = 3
+        Spc.SeparateNumber = 2
         Spc.MaximumRange = 5
         Spc.MinimumRange = -5
         Dim Data As Object = Nothing
@@ -123,7 +123,7 @@ Public Class FormTests
         Assert.NotEqual(0, Spc.GetMaximumDataEx(5, Value, Index))
 
         ' Classes [0, 5) and [5, 10] hold 4, 2 and 8, 7, 7.
-        Spc.SeparateNumber = 3
+        Spc.SeparateNumber = 2
         Spc.MaximumRange = 10
         Spc.MinimumRange = 0
         Dim Doubles(1) As Double, Counts(1) As Integer

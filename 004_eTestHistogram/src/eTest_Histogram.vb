@@ -224,7 +224,7 @@ Public Class eTest_Histogram
 
         ' ヒストグラムの表示
         AxAcxBar1.DataMaximumRange = CSng(SampledData)
-        AxAcxBar1.BarNumber = CShort(m_Limit * 2)
+        AxAcxBar1.BarNumber = CShort(m_Limit * 2 + 1)
         AxAcxBar1.ItemMinimumRange = CSng(-(m_Limit))
         AxAcxBar1.ItemMaximumRange = CSng(m_Limit)
         AxAcxBar1.DisplayData((Data))
@@ -232,7 +232,7 @@ Public Class eTest_Histogram
         ' ファイルへの保存
         AxAcxLog1.FileName = "eTest_Histogram.csv"
         AxAcxLog1.BlockDataColumn = 1
-        AxAcxLog1.BlockDataCount = CInt(m_Limit * 2)
+        AxAcxLog1.BlockDataCount = CInt(m_Limit * 2 + 1)
         AxAcxLog1.Start()
         AxAcxLog1.WriteBlockData((Data))
         AxAcxLog1.Stop()

@@ -118,7 +118,7 @@ namespace ActiveX
             Array data = vOutData as Array;
             if (data == null)
                 return Fail(ERR_NOT_ARRAY);
-            if (data.Length < SeparateNumber - 1)
+            if (data.Length < SeparateNumber)
                 return Fail(ERR_ARRAY_TOO_SMALL);
 
             int[] counts = CountHistogram();
@@ -175,7 +175,7 @@ namespace ActiveX
                 case ERR_START_INDEX:
                     return "The start index is outside the data.";
                 case ERR_ARRAY_TOO_SMALL:
-                    return "The array has room for fewer than SeparateNumber - 1 counts.";
+                    return "The array has room for fewer than SeparateNumber counts.";
                 default:
                     return "Unknown error code.";
             }
@@ -207,13 +207,13 @@ namespace ActiveX
         }
 
         /// <summary>
-        /// Gives the counts of the SeparateNumber - 1 classes between SeparateNumber equally spaced
-        /// boundaries from MinimumRange to MaximumRange. A class holds its lower boundary, the last
-        /// one its upper boundary too. Values outside the range are counted for RangeOverHistogram.
+        /// Gives the counts of the SeparateNumber equal classes from MinimumRange to MaximumRange. A
+        /// class holds its lower boundary, the last one its upper boundary too. Values outside the
+        /// range are counted for RangeOverHistogram.
         /// </summary>
         private int[] CountHistogram()
         {
-            int[] counts = new int[SeparateNumber - 1];
+            int[] counts = new int[SeparateNumber];
             double width = (MaximumRange - MinimumRange) / (double)counts.Length;
             int above = 0;
             int below = 0;
