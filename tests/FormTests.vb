@@ -75,6 +75,11 @@ Public Class FormTests
         Dim Bar = CType(CType(Field("AxAcxBar1"), AxACXBARLib.AxAcxBar).GetOcx(), ActiveX.AcxBarStandIn)
         Assert.Equal(Array.ConvertAll(Counts, Function(c) CDbl(c)), Bar.Values)
         Assert.EndsWith("データ取得と解析が完了しました。" & vbCrLf, Field("TextInf").Text)
+
+        ' 70000 samples at 1.5 V total about 2.6E9, more than an Integer holds.
+        Field("TextSamples").Text = "70000"
+        Press("ButtonStart")
+        Assert.InRange(CDbl(Field("LabelTotal").Text), 37683 * 70000.0 - 70000, 37683 * 70000.0 + 70000)
     End Sub
 
     <Fact>

@@ -18,7 +18,7 @@ Public Class eTest_Histogram
     Dim m_SD As Single           ' 標準偏差
     Dim m_Max As Integer         ' 最大値
     Dim m_Min As Integer         ' 最小値
-    Dim m_Total As Integer       ' 合計値
+    Dim m_Total As Long          ' 合計値
 
 
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
