@@ -210,7 +210,7 @@ namespace ACXSPCLib
             // FindConnectionPoint fails, it throws, and the add that called Init fails before any
             // sink is advised.
             m_ConnectionPointContainer.FindConnectionPoint(ref GUID, out pConnectionPoint);
-            m_ConnectionPoint = (System.Runtime.InteropServices.ComTypes.IConnectionPoint)pConnectionPoint;
+            m_ConnectionPoint = pConnectionPoint;
             m_aEventSinkHelpers = new System.Collections.ArrayList();
         }
 

@@ -48,7 +48,7 @@ namespace ACXLOGLib
             // the control's error event source.
             Guid tcGuid = new Guid(new byte[] { 5, 0xc5, 3, 0x4e, 0x55, 0x6a, 210, 0x11, 0x9f, 0x12, 0, 0x80, 0x4c, 12, 14, 0x1d });
             this.m_ConnectionPointContainer.FindConnectionPoint(ref tcGuid, out connectionPoint);
-            this.m_ConnectionPoint = (ComTypes.IConnectionPoint) connectionPoint;
+            this.m_ConnectionPoint = connectionPoint;
             this.m_aEventSinkHelpers = new ArrayList();
         }
 

@@ -255,7 +255,7 @@ namespace ACXBARLib
             // If the container does not support that interface, this call throws before any field
             // changes.
             this.m_ConnectionPointContainer.FindConnectionPoint(ref eventsGuid, out pConnectionPoint);
-            this.m_ConnectionPoint = (IConnectionPoint) pConnectionPoint;
+            this.m_ConnectionPoint = pConnectionPoint;
 
             // Create the sink helper list.
             m_aEventSinkHelpers = new ArrayList();

@@ -247,7 +247,7 @@ namespace AxACXSPCLib
             
             // The cast to float is applied to whatever the interop signature returns. If that type
             // is wider, precision is lost here.
-            float ret_val =  (float)ocx.GetAverageData();
+            float ret_val =  ocx.GetAverageData();
             return ret_val;
         }
         public virtual float GetMaximumData()
@@ -255,7 +255,7 @@ namespace AxACXSPCLib
             if(ocx == null)
                 throw new AxHost.InvalidActiveXStateException("GetMaximumData", AxHost.ActiveXInvokeKind.MethodInvoke);
             
-            float ret_val =  (float)ocx.GetMaximumData();
+            float ret_val =  ocx.GetMaximumData();
             return ret_val;
         }
         public virtual float GetMinimumData()
@@ -263,7 +263,7 @@ namespace AxACXSPCLib
             if(ocx == null)
                 throw new AxHost.InvalidActiveXStateException("GetMinimumData", AxHost.ActiveXInvokeKind.MethodInvoke);
             
-            float ret_val =  (float)ocx.GetMinimumData();
+            float ret_val =  ocx.GetMinimumData();
             return ret_val;
         }
         public virtual float GetStdDevData()
@@ -271,7 +271,7 @@ namespace AxACXSPCLib
             if(ocx == null)
                 throw new AxHost.InvalidActiveXStateException("GetStdDevData", AxHost.ActiveXInvokeKind.MethodInvoke);
             
-            float ret_val =  (float)ocx.GetStdDevData();
+            float ret_val =  ocx.GetStdDevData();
             return ret_val;
         }
         public virtual float GetSumData()
@@ -279,7 +279,7 @@ namespace AxACXSPCLib
             if(ocx == null)
                 throw new AxHost.InvalidActiveXStateException("GetSumData", AxHost.ActiveXInvokeKind.MethodInvoke);
             
-            float ret_val =  (float)ocx.GetSumData();
+            float ret_val =  ocx.GetSumData();
             return ret_val;
         }
         /// <summary>
@@ -316,7 +316,7 @@ namespace AxACXSPCLib
             if(ocx == null)
                 throw new AxHost.InvalidActiveXStateException("get_Value", AxHost.ActiveXInvokeKind.MethodInvoke);
             
-            float ret_val =  (float)ocx.get__Value(lArrayNumber);
+            float ret_val =  ocx.get__Value(lArrayNumber);
             return ret_val;
         }
         public virtual void set_Value(int lArrayNumber, float param0)
