@@ -204,12 +204,12 @@ namespace ACXSPCLib
         private void Init()
         {
             System.Runtime.InteropServices.ComTypes.IConnectionPoint pConnectionPoint = null;
-            Guid GUID = new Guid(new byte[] { 0x45, 0xb6, 0xf7, 0xfc, 0x8a, 0x46, 0xd3, 0x11, 0xa6, 0x33, 0, 0x40, 0x33, 170, 0xf1, 0xa6 });
+            Guid eventsGuid = new Guid(new byte[] { 0x45, 0xb6, 0xf7, 0xfc, 0x8a, 0x46, 0xd3, 0x11, 0xa6, 0x33, 0, 0x40, 0x33, 170, 0xf1, 0xa6 });
 
             // The connection point container was supplied in the constructor. If
             // FindConnectionPoint fails, it throws, and the add that called Init fails before any
             // sink is advised.
-            m_ConnectionPointContainer.FindConnectionPoint(ref GUID, out pConnectionPoint);
+            m_ConnectionPointContainer.FindConnectionPoint(ref eventsGuid, out pConnectionPoint);
             m_ConnectionPoint = pConnectionPoint;
             m_aEventSinkHelpers = new System.Collections.ArrayList();
         }
@@ -231,15 +231,15 @@ namespace ACXSPCLib
                     // Each add creates its own sink with its own Advise cookie. The component
                     // therefore calls every sink for every event, and a sink only forwards events
                     // whose delegate field is set.
-                    var h2 = new _DAcxSPCEvents_SinkHelper();
-                    int num;
+                    var helper = new _DAcxSPCEvents_SinkHelper();
+                    int cookie;
 
                     // The cookie returned here is the only handle Unadvise accepts. It is stored
                     // on the helper so that remove can detach exactly this sink.
-                    m_ConnectionPoint.Advise(h2, out num);
-                    h2.m_dwCookie = num;
-                    h2.m_OnErrorDelegate = value;
-                    m_aEventSinkHelpers.Add(h2);
+                    m_ConnectionPoint.Advise(helper, out cookie);
+                    helper.m_dwCookie = cookie;
+                    helper.m_OnErrorDelegate = value;
+                    m_aEventSinkHelpers.Add(helper);
                 }
                 finally
                 {
@@ -305,13 +305,13 @@ namespace ACXSPCLib
                     // Each add creates its own sink with its own Advise cookie. The component
                     // therefore calls every sink for every event, and a sink only forwards events
                     // whose delegate field is set.
-                    var h2 = new _DAcxSPCEvents_SinkHelper();
-                    int num;
+                    var helper = new _DAcxSPCEvents_SinkHelper();
+                    int cookie;
 
-                    m_ConnectionPoint.Advise(h2, out num);
-                    h2.m_dwCookie = num;
-                    h2.m_RangeOverHistogramDelegate = value;
-                    m_aEventSinkHelpers.Add(h2);
+                    m_ConnectionPoint.Advise(helper, out cookie);
+                    helper.m_dwCookie = cookie;
+                    helper.m_RangeOverHistogramDelegate = value;
+                    m_aEventSinkHelpers.Add(helper);
                 }
                 finally
                 {

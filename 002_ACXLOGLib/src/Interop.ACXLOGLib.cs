@@ -46,8 +46,8 @@ namespace ACXLOGLib
             // This GUID, read byte by byte, is 4E03C505-6A55-11D2-9F12-00804C0C0E1D, the
             // _DAcxLogEvents interface declared below. FindConnectionPoint needs that IID to reach
             // the control's error event source.
-            Guid tcGuid = new Guid(new byte[] { 5, 0xc5, 3, 0x4e, 0x55, 0x6a, 210, 0x11, 0x9f, 0x12, 0, 0x80, 0x4c, 12, 14, 0x1d });
-            this.m_ConnectionPointContainer.FindConnectionPoint(ref tcGuid, out connectionPoint);
+            Guid eventsGuid = new Guid(new byte[] { 5, 0xc5, 3, 0x4e, 0x55, 0x6a, 210, 0x11, 0x9f, 0x12, 0, 0x80, 0x4c, 12, 14, 0x1d });
+            this.m_ConnectionPointContainer.FindConnectionPoint(ref eventsGuid, out connectionPoint);
             this.m_ConnectionPoint = connectionPoint;
             this.m_aEventSinkHelpers = new ArrayList();
         }
