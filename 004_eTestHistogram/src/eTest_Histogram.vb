@@ -101,7 +101,6 @@ Public Class eTest_Histogram
     Private Sub ButtonStart_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonStart.Click
 
         Dim Err As Integer
-        Dim ReturnCode As Integer
         Dim BufferData() As Integer
         Dim Data As Object = Nothing
         Dim Resolution As Short
@@ -198,23 +197,22 @@ Public Class eTest_Histogram
         End If
 
         ' 目標値をビン変換する
-        ReturnCode = VoltToBinary(10, -10, Resolution, m_Target)
-        m_TargetBin = ReturnCode
+        m_TargetBin = VoltToBinary(10, -10, Resolution, m_Target)
         LabelTargetBin.Text = m_TargetBin
 
         ' 取得データをヒストグラム用のデータに変換
         For i = 0 To (SampledData - 1)
             ' Shifts every reading so that the target code becomes 0, centring the histogram on
             ' the target; a reading equal to the target bin lands at offset 0 LSB.
-            BufferData(i) = BufferData(i) - ReturnCode
+            BufferData(i) = BufferData(i) - m_TargetBin
         Next i
 
         ' ヒストグラム処理
         AxAcxSPC1.SetDataValue((Data))
         ' With m_Limit 5 this is 11, spanning -5 to +5 LSB around the target.
         AxAcxSPC1.SeparateNumber = CShort(m_Limit * 2 + 1)
-        AxAcxSPC1.MaximumRange = CSng(m_Limit)
-        AxAcxSPC1.MinimumRange = CSng(-(m_Limit))
+        AxAcxSPC1.MaximumRange = m_Limit
+        AxAcxSPC1.MinimumRange = -m_Limit
 
         ' ヒストグラムデータの取得
         Data = Nothing
@@ -225,8 +223,8 @@ Public Class eTest_Histogram
         ' ヒストグラムの表示
         AxAcxBar1.DataMaximumRange = CSng(SampledData)
         AxAcxBar1.BarNumber = CShort(m_Limit * 2 + 1)
-        AxAcxBar1.ItemMinimumRange = CSng(-(m_Limit))
-        AxAcxBar1.ItemMaximumRange = CSng(m_Limit)
+        AxAcxBar1.ItemMinimumRange = -m_Limit
+        AxAcxBar1.ItemMaximumRange = m_Limit
         AxAcxBar1.DisplayData((Data))
 
         ' ファイルへの保存
