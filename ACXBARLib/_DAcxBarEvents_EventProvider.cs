@@ -251,7 +251,7 @@ namespace ACXBARLib
             IConnectionPoint pConnectionPoint = null;
 
             // Get IConnectionPoint for required interface.
-            Guid eventsGuid = new Guid("70703485-1823-11D3-8894-00A0C97799F6");
+            Guid eventsGuid = typeof(_DAcxBarEvents).GUID;
             // If the container does not support that interface, this call throws before any field
             // changes.
             this.m_ConnectionPointContainer.FindConnectionPoint(ref eventsGuid, out pConnectionPoint);

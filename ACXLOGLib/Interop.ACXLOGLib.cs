@@ -43,10 +43,9 @@ namespace ACXLOGLib
         private void Init()
         {
             ComTypes.IConnectionPoint connectionPoint = null;
-            // This GUID, read byte by byte, is 4E03C505-6A55-11D2-9F12-00804C0C0E1D, the
-            // _DAcxLogEvents interface declared below. FindConnectionPoint needs that IID to reach
-            // the control's error event source.
-            Guid eventsGuid = new Guid(new byte[] { 5, 0xc5, 3, 0x4e, 0x55, 0x6a, 210, 0x11, 0x9f, 0x12, 0, 0x80, 0x4c, 12, 14, 0x1d });
+            // FindConnectionPoint needs the IID of the _DAcxLogEvents interface declared below to
+            // reach the control's error event source.
+            Guid eventsGuid = typeof(_DAcxLogEvents).GUID;
             this.m_ConnectionPointContainer.FindConnectionPoint(ref eventsGuid, out connectionPoint);
             this.m_ConnectionPoint = connectionPoint;
             this.m_aEventSinkHelpers = new ArrayList();

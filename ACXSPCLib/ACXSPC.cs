@@ -199,12 +199,12 @@ namespace ACXSPCLib
 
         /// <summary>
         /// Init connects lazily on the first add. It looks up the connection point for the event
-        /// interface, identified by the GUID built below, and starts an empty sink list.
+        /// interface, identified by its GUID, and starts an empty sink list.
         /// </summary>
         private void Init()
         {
             System.Runtime.InteropServices.ComTypes.IConnectionPoint pConnectionPoint = null;
-            Guid eventsGuid = new Guid(new byte[] { 0x45, 0xb6, 0xf7, 0xfc, 0x8a, 0x46, 0xd3, 0x11, 0xa6, 0x33, 0, 0x40, 0x33, 170, 0xf1, 0xa6 });
+            Guid eventsGuid = typeof(_DAcxSPCEvents).GUID;
 
             // The connection point container was supplied in the constructor. If
             // FindConnectionPoint fails, it throws, and the add that called Init fails before any
